@@ -68,7 +68,7 @@ Public Class frmOrder
             dal.getProducts(conn, Me._productsDS)
 
             'set datagrid.datasource
-            dgdProducts.DataSource = _productsDS
+            dgdProducts.SetDataBinding(_productsDS, "Products")
 
         Catch ex As Exception
 

@@ -1,0 +1,16 @@
+Imports System.Web.Services
+Imports TransactionDemoBusinessLogic
+<WebService(Namespace:="http://tempuri.org/TransactionDemoWebService/Service1")> _
+Public Class SalesComponentWEB
+    Inherits WebService
+
+    <WebMethod()> _
+    Public Function MakeSale(ByVal connectionString As String, ByVal customerID As String, ByVal productID As Integer, ByVal requestedQty As Integer, ByVal unitPrice As Double, ByVal discount As Double) As Boolean
+
+        'the manual transaction component makes the sale
+        Dim sale As New ManualSalesComponent()
+        Return sale.MakeSale(connectionString, customerID, productID, requestedQty, unitPrice, discount)
+
+    End Function
+
+End Class
