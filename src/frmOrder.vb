@@ -3,7 +3,7 @@ Imports TransactionDemoBusinessLogic
 Imports TransactionDemoDataAccess
 Public Class frmOrder
 
-    Private Const _connString As String = "data source=localhost;initial catalog=northwind;user id=sa;password=;"
+    Private Shared ReadOnly _connString As String = System.Configuration.ConfigurationManager.ConnectionStrings("northwind").ConnectionString
 
 	<STAThread()>   
     Public Shared Sub Main()
@@ -145,8 +145,9 @@ Public Class frmOrder
                         'success
                         lstStatus.Items.Add("product: " + Product.ProductName + " sold successfully.")
 
-                        'set temp data, but don't save
+                        'set temp data, but don't save; a sold product is no longer ordered
                         Product.UnitsInStock = CShort(Product.UnitsInStock - Product.RequestedQuantity)
+                        Product.AcceptChanges()
 
                     Else
 

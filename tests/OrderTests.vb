@@ -70,6 +70,23 @@ Public Class OrderTests
         Assert.Equal(orders + 2, ReadNumber("SELECT COUNT(*) FROM Orders"))
         Assert.Equal(stock - 3, ReadNumber(stockSql))
         Assert.Equal(firstStock - 2, first.UnitsInStock)
+
+        'sold products are no longer ordered: a second click sells nothing
+        CType(form.Controls(button), Button).PerformClick()
+        Assert.Empty(form.lstStatus.Items)
+        Assert.Equal(orders + 2, ReadNumber("SELECT COUNT(*) FROM Orders"))
+        form.Close()
+
+    End Sub
+
+    <Fact()> _
+    Public Sub WebServiceSellsOnItsOwnConnection()
+
+        'the form reads its connection string before any web service client, as in the program
+        Dim form As frmOrder = OpenForm()
+
+        'a caller without the database's connection string can still sell
+        Assert.True(New localhost.SalesComponentWeb().MakeSale("", "BLUEB", 1, 1, 18, 0))
         form.Close()
 
     End Sub

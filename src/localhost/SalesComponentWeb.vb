@@ -19,12 +19,13 @@ Namespace localhost
         
         <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/TransactionDemoWebService/Service1/MakeSale", RequestNamespace:="http://tempuri.org/TransactionDemoWebService/Service1", ResponseNamespace:="http://tempuri.org/TransactionDemoWebService/Service1", Use:=System.Web.Services.Description.SoapBindingUse.[Literal], ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function MakeSale(ByVal connectionString As String, ByVal customerID As String, ByVal productID As Integer, ByVal requestedQty As Integer, ByVal unitPrice As Double, ByVal discount As Double) As Boolean Implements TransactionDemoBusinessLogic.ISalesComponent.MakeSale
-            Dim results() As Object = Me.Invoke("MakeSale", New Object() {connectionString, customerID, productID, requestedQty, unitPrice, discount})
+            'the service connects with its own connection string: none is sent
+            Dim results() As Object = Me.Invoke("MakeSale", New Object() {Nothing, customerID, productID, requestedQty, unitPrice, discount})
             Return CType(results(0),Boolean)
         End Function
         
         Public Function BeginMakeSale(ByVal connectionString As String, ByVal customerID As String, ByVal productID As Integer, ByVal requestedQty As Integer, ByVal unitPrice As Double, ByVal discount As Double, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
-            Return Me.BeginInvoke("MakeSale", New Object() {connectionString, customerID, productID, requestedQty, unitPrice, discount}, callback, asyncState)
+            Return Me.BeginInvoke("MakeSale", New Object() {Nothing, customerID, productID, requestedQty, unitPrice, discount}, callback, asyncState)
         End Function
         
         Public Function EndMakeSale(ByVal asyncResult As System.IAsyncResult) As Boolean
